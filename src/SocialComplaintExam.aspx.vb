@@ -575,6 +575,16 @@ Partial Class EMR_SocialComplaintExam
 
     End Sub
 
+    Protected Sub rptComplaintExam_ItemCreated(sender As Object, e As RepeaterItemEventArgs) Handles rptComplaintExam.ItemCreated
+        ' Mono's HtmlSelect drops its options when it is bound without a DataSource: each period-type list binds its own
+        Dim cmbPeriodType As HtmlSelect = CType(e.Item.FindControl("cmbPeriodType"), HtmlSelect)
+        If Not IsNothing(cmbPeriodType) Then
+            cmbPeriodType.DataSource = New ArrayList(cmbPeriodType.Items)
+            cmbPeriodType.DataTextField = "Text"
+            cmbPeriodType.DataValueField = "Value"
+        End If
+    End Sub
+
     Protected Sub rptPreviousComplaints_ItemDataBound(sender As Object, e As RepeaterItemEventArgs) Handles rptPreviousComplaints.ItemDataBound
         Dim hdnPeriodType As HtmlInputHidden
         Dim lblItem As Label
