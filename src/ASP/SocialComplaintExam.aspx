@@ -14,6 +14,8 @@
     <meta http-equiv="X-UA-Compatible" content="IE=10" />
     <meta http-equiv="X-UA-Compatible" content="IE=11" />
     <title>Cylaza - Social/Complaint</title>
+    <script type="text/javascript" src="../Scripts/jquery-1.10.2.min.js"></script>
+    <script type="text/javascript" src="../Scripts/SocialComplaintExam.js"></script>
     
     <script type="text/javascript">
         var ScreenType = '<%= HttpUtility.JavaScriptStringEncode(Request("Type")) %>';
