@@ -22,8 +22,9 @@ Public Module TestData
         Return Prefix & Guid.NewGuid().ToString("N").Substring(0, 10)
     End Function
 
+    ' The item's number, 0 for a name that is not an item.
     Public Function ItemNo(Name As String) As Integer
-        Return Query("SELECT edn_slno FROM emr_item WHERE edc_desc = @name", "name", Name)
+        Return If(Query("SELECT edn_slno FROM emr_item WHERE edc_desc = @name", "name", Name), 0)
     End Function
 
     Public Sub AddFavourite(Doctor As String, Item As String, Optional Mandatory As String = "N", Optional LoadPrevious As String = "N")
@@ -36,7 +37,7 @@ Public Module TestData
                                    "visit", Visit, "patient", Patient, "doctor", Doctor, "date", VisitDate)
         For i As Integer = 0 To Habits.Length - 1 Step 3
             Query("INSERT INTO emr_complaint (opn_key, item_type, itemslno, description, useyes, period, periodtype) VALUES (@key, 7, @item, @name, 1, @period, @type)",
-                  "key", Key, "item", If(Query("SELECT edn_slno FROM emr_item WHERE edc_desc = @name", "name", Habits(i)), 0), "name", Habits(i), "period", Habits(i + 1), "type", Habits(i + 2))
+                  "key", Key, "item", ItemNo(Habits(i)), "name", Habits(i), "period", Habits(i + 1), "type", Habits(i + 2))
         Next
         Return Key
     End Function
