@@ -9,6 +9,12 @@ Imports System.Web.HttpContext
 Partial Class EMR_SocialComplaintExam
     Inherits System.Web.UI.Page
 
+    Protected Sub Page_PreInit(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.PreInit
+        ' Mono validates a text field's event when it raises its change, in the posted order: after the check list's
+        ' handler has rebound the grid, the grid's old fields fail it. So the page validates no events.
+        EnableEventValidation = False
+    End Sub
+
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If Not IsPostBack Then
             Dim clsCommFun As New GenFunction

@@ -25,11 +25,14 @@ Public Class PageClient
         For i As Integer = 0 To NamesAndValues.Length - 1 Step 2
             If NamesAndValues(i + 1) Is Nothing Then Fields.Remove(NamesAndValues(i)) Else Fields(NamesAndValues(i)) = NamesAndValues(i + 1)
         Next
+        ' In the page's order, as the browser posts them (an image's click, which the page does not name, last)
+        Dim Order As List(Of String) = Regex.Matches(Html, "<(?:input|select|textarea)\b[^>]*\sname=""([^""]*)""").Cast(Of Match).Select(Function(m) WebUtility.HtmlDecode(m.Groups(1).Value)).ToList()
+        Dim Posted = Fields.OrderBy(Function(f) If(Order.Contains(f.Key), Order.IndexOf(f.Key), Order.Count))
         Dim Action As String = WebUtility.HtmlDecode(Regex.Match(Html, "<form[^>]*action=""([^""]*)""").Groups(1).Value)
         Dim Request As HttpWebRequest = WebRequest.Create(New Uri(Url, Action))
         Request.Method = "POST"
         Request.ContentType = "application/x-www-form-urlencoded"
-        Send(Request, String.Join("&", Fields.Select(Function(f) WebUtility.UrlEncode(f.Key) & "=" & WebUtility.UrlEncode(f.Value))))
+        Send(Request, String.Join("&", Posted.Select(Function(f) WebUtility.UrlEncode(f.Key) & "=" & WebUtility.UrlEncode(f.Value))))
     End Sub
 
     ' Clicks an image button (Add, Delete) of the grid.
@@ -50,24 +53,23 @@ Public Class PageClient
         End Using
     End Sub
 
-    ' The fields the form posts: enabled inputs with their values, ticked boxes, selected options, text areas.
+    ' The fields the browser's partial postback posts, disabled ones too: inputs with their values, ticked boxes, selected options, text areas.
     Public Function FormFields() As Dictionary(Of String, String)
         Dim Fields As New Dictionary(Of String, String)
         For Each Tag As Match In Regex.Matches(Html, "<input\b[^>]*>")
             Dim Name As String = Attribute(Tag.Value, "name"), Type As String = Attribute(Tag.Value, "type")
-            If Name Is Nothing OrElse Regex.IsMatch(Tag.Value, "\sdisabled\b") OrElse {"button", "submit", "image"}.Contains(Type) Then Continue For
+            If Name Is Nothing OrElse {"button", "submit", "image"}.Contains(Type) Then Continue For
             If Type = "checkbox" Then
                 If Tag.Value.Contains("checked=") Then Fields(Name) = If(Attribute(Tag.Value, "value"), "on")
             Else
                 Fields(Name) = If(Attribute(Tag.Value, "value"), "")
             End If
         Next
-        For Each Area As Match In Regex.Matches(Html, "<textarea\b([^>]*)>(.*?)</textarea>", RegexOptions.Singleline)
-            If Not Regex.IsMatch(Area.Groups(1).Value, "\sdisabled\b") Then Fields(Attribute(Area.Value, "name")) = WebUtility.HtmlDecode(Area.Groups(2).Value)
+        For Each Area As Match In Regex.Matches(Html, "<textarea\b[^>]*>(.*?)</textarea>", RegexOptions.Singleline)
+            Fields(Attribute(Area.Value, "name")) = WebUtility.HtmlDecode(Area.Groups(1).Value)
         Next
-        For Each List As Match In Regex.Matches(Html, "<select\b([^>]*)>(.*?)</select>", RegexOptions.Singleline)
-            If Regex.IsMatch(List.Groups(1).Value, "\sdisabled\b") Then Continue For
-            Dim Options As MatchCollection = Regex.Matches(List.Groups(2).Value, "<option\b[^>]*>")
+        For Each List As Match In Regex.Matches(Html, "<select\b[^>]*>(.*?)</select>", RegexOptions.Singleline)
+            Dim Options As MatchCollection = Regex.Matches(List.Groups(1).Value, "<option\b[^>]*>")
             Dim Chosen As Match = Options.Cast(Of Match).FirstOrDefault(Function(o) o.Value.Contains("selected="))
             If Chosen Is Nothing AndAlso Options.Count > 0 Then Chosen = Options(0)
             If Chosen IsNot Nothing Then Fields(Attribute(List.Value, "name")) = Attribute(Chosen.Value, "value")
