@@ -64,6 +64,12 @@ Public Class SocialHistoryTests
         Assert.That(Page.GridRows(), [Is].EqualTo({"Alcohol", "Drugs"}))
         Assert.That(Page.Ticked(), [Is].EquivalentTo({"Alcohol", "Drugs"}))
         Assert.That(Page.FormFields()(Page.RowField(0, "txtDetails")), [Is].EqualTo("weekends"))
+        ' A row left with neither No nor Yes keeps its period open
+        Page.Tick("Smoking", True, Page.RowField(0, "chkYes"), Nothing)
+        For Each Field As String In {"txtPeriod", "cmbPeriodType"}
+            Dim Tag As String = Regex.Match(Page.Html, "<\w+ name=""" & Regex.Escape(Page.RowField(0, Field)) & """[^>]*>").Value
+            Assert.That(Tag, Does.Contain(Field).And.Not.Contain("disabled"))
+        Next
     End Sub
 
     ' Job 4

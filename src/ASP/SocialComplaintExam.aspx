@@ -111,11 +111,11 @@
                                     <td style="text-align:center;">
                                         <input type="hidden" id="hdnNo" runat="server" value='<%# Container.DataItem("UseNo") %>' /><input id="chkNo" name="chkNo" type="checkbox" runat="server" /><label class="lblForchkNo" for="chkNo">No</label></td>
                                     <td style="text-align:center;">
-                                        <input type="hidden" id="HdnYes" runat="server" value='<%# Container.DataItem("UseYes") %>' /><input id="chkYes" name="chkYes" type="checkbox" runat="server" /><label class="lblForchkYes" for="chkYes">Yes</labe></td>
+                                        <input type="hidden" id="HdnYes" runat="server" value='<%# Container.DataItem("UseYes") %>' /><input id="chkYes" name="chkYes" type="checkbox" runat="server" /><label class="lblForchkYes" for="chkYes">Yes</label></td>
                                     <td style="">
-                                        <input type="text" style="width: 25px; text-align: center;" id="txtPeriod" runat="server" maxlength="4" onkeypress=" return NumbersOnly(event)" value='<%# Container.DataItem("Period") %>' disabled='<%# IIf(IsDBNull(Container.DataItem("UseNo")) <> 1, True, False) %>' /></td>
+                                        <input type="text" style="width: 25px; text-align: center;" id="txtPeriod" runat="server" maxlength="4" onkeypress=" return NumbersOnly(event)" value='<%# Container.DataItem("Period") %>' disabled='<%# IIf(Convert.ToString(Container.DataItem("UseNo")) = "1", True, False) %>' /></td>
                                     <td style="">
-                                        <select id="cmbPeriodType" runat="server" disabled='<%# IIf(IsDBNull(Container.DataItem("UseNo")) <> 1, True, False) %>'>
+                                        <select id="cmbPeriodType" runat="server" disabled='<%# IIf(Convert.ToString(Container.DataItem("UseNo")) = "1", True, False) %>'>
                                             <option value="0" selected="selected">--Select--</option>
                                             <option value="1">Hour(s)</option>
                                             <option value="2">Day(s)</option>

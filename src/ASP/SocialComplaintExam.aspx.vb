@@ -296,7 +296,7 @@ Namespace ASP
             Dim target As HtmlInputText = CType(sender, HtmlInputText)
             Dim container As RepeaterItem = CType(target.BindingContainer, RepeaterItem)
             target.Value = Convert.ToString(container.DataItem("Period"), CultureInfo.CurrentCulture)
-            target.Disabled = CBool(IIf(IsDBNull(container.DataItem("UseNo")) <> 1, True, False))
+            target.Disabled = CBool(IIf(Convert.ToString(container.DataItem("UseNo"), CultureInfo.CurrentCulture) = "1", True, False))
         End Sub
 
         <DebuggerNonUserCode()>
@@ -373,7 +373,7 @@ Namespace ASP
         Public Sub __DataBinding__control13(ByVal sender As Object, ByVal e As EventArgs)
             Dim target As HtmlSelect = CType(sender, HtmlSelect)
             Dim container As RepeaterItem = CType(target.BindingContainer, RepeaterItem)
-            target.Disabled = CBool(IIf(IsDBNull(container.DataItem("UseNo")) <> 1, True, False))
+            target.Disabled = CBool(IIf(Convert.ToString(container.DataItem("UseNo"), CultureInfo.CurrentCulture) = "1", True, False))
         End Sub
 
         <DebuggerNonUserCode()>
@@ -491,7 +491,7 @@ Namespace ASP
             parser.AddParsedSubObject(yesHidden)
             Dim yesCheck As HtmlInputCheckBox = __BuildControl__control11()
             parser.AddParsedSubObject(yesCheck)
-            parser.AddParsedSubObject(New LiteralControl("<label class=""lblForchkYes"" for=""chkYes"">Yes</labe></td>" & vbCrLf & "                                    <td style="""">" & vbCrLf & "                                        "))
+            parser.AddParsedSubObject(New LiteralControl("<label class=""lblForchkYes"" for=""chkYes"">Yes</label></td>" & vbCrLf & "                                    <td style="""">" & vbCrLf & "                                        "))
             Dim periodText As HtmlInputText = __BuildControl__control12()
             parser.AddParsedSubObject(periodText)
             parser.AddParsedSubObject(New LiteralControl("</td>" & vbCrLf & "                                    <td style="""">" & vbCrLf & "                                        "))
