@@ -1,6 +1,6 @@
 Imports System.IO
 
-' The page's jobs, driven over HTTP against the started site and its database.
+' The page driven over HTTP against the started site and its database.
 Public Class SocialHistoryTests
     Private Page As PageClient
     Private Patient, Doctor, Visit As String
@@ -23,7 +23,6 @@ Public Class SocialHistoryTests
         Return Query("SELECT " & Column & " FROM emr_complaint e JOIN op_consultation c ON c.opn_key = e.opn_key WHERE c.visit_slno = @visit", "visit", Visit)
     End Function
 
-    ' Job 1
     <Test>
     Public Sub OpeningAVisit_ShowsItsHabitsTickedInTheCheckList()
         AddVisit(Patient, Visit, Doctor, Date.Today, "Smoking", 2, 5)
@@ -37,7 +36,6 @@ Public Class SocialHistoryTests
         Assert.That(Fields(Page.RowField(0, "cmbPeriodType")), [Is].EqualTo("5"))
     End Sub
 
-    ' Job 2
     <Test>
     Public Sub AConsultationThatIsNotEditable_OpensReadOnly()
         Const DisableScript As String = "$('input, select,  textarea').attr('disabled','disabled');"
@@ -50,7 +48,6 @@ Public Class SocialHistoryTests
         Assert.That(Page.GridRows(), [Is].EqualTo({"Smoking"}))
     End Sub
 
-    ' Job 3
     <Test>
     Public Sub TickingAndUntickingAHabit_AddsAndRemovesItsRow_OtherRowsKeepTheirEdits()
         Page.Open(PageUrl())
@@ -72,7 +69,6 @@ Public Class SocialHistoryTests
         Next
     End Sub
 
-    ' Job 4
     <Test>
     Public Sub AddingAHabitInTheFooter_AddsItsRow()
         Page.Open(PageUrl())
@@ -89,7 +85,6 @@ Public Class SocialHistoryTests
         Assert.That(Fields.ContainsKey(Page.RowField(1, "chkNo")) And Not Fields.ContainsKey(Page.RowField(1, "chkYes")))
     End Sub
 
-    ' Job 5
     <Test>
     Public Sub DeletingARow_RemovesIt_RenumbersTheRest_UnticksItsItem()
         AddVisit(Patient, Visit, Doctor, Date.Today, "Smoking", 0, 0, "Alcohol", 0, 0, "Drugs", 0, 0)
@@ -100,7 +95,6 @@ Public Class SocialHistoryTests
         Assert.That(Page.FormFields()(Page.RowField(1, "txtSlno")), [Is].EqualTo("2"))
     End Sub
 
-    ' Job 6
     <Test>
     Public Sub SaveAndContinue_StoresTheRowsAndGoesToTheNextPage()
         Page.Open(PageUrl())
@@ -113,7 +107,7 @@ Public Class SocialHistoryTests
         Assert.That(Page.GridRows(), [Is].EqualTo({"Smoking"}))
     End Sub
 
-    ' Job 7, the server side: Done reloads the check list from the doctor's favourites
+    ' The favourites box's server side; its client side is in ClientSideTests
     <Test>
     Public Sub FavouritesDone_ReloadsTheCheckListFromTheFavourites()
         Page.Open(PageUrl())
