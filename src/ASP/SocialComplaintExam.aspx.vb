@@ -758,8 +758,7 @@ Namespace ASP
             target.SetDataBoundString(0, Convert.ToString(container.DataItem("rowno"), CultureInfo.CurrentCulture))
             target.SetDataBoundString(1, Convert.ToString(container.DataItem("DESCRIPTION"), CultureInfo.CurrentCulture))
             target.SetDataBoundString(2, Convert.ToString(IIf(container.DataItem("USEYES") = "1", "Yes", "No"), CultureInfo.CurrentCulture))
-            Dim hasPeriod As Boolean = container.DataItem("PERIOD") <> "0"
-            target.SetDataBoundString(3, Convert.ToString(IIf(hasPeriod, container.DataItem("PERIOD"), ""), CultureInfo.CurrentCulture))
+            target.SetDataBoundString(3, Convert.ToString(IIf(container.DataItem("PERIOD") <> "0", container.DataItem("PERIOD"), ""), CultureInfo.CurrentCulture))
         End Sub
 
         <DebuggerNonUserCode()>
