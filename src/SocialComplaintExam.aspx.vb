@@ -151,7 +151,7 @@ Partial Class EMR_SocialComplaintExam
 
     Private Function LoadItems() As Boolean
         Dim DTO As DataTable
-        Dim EMRItemDto As New EMRItemBLL
+        Dim EMRItemBLL As New EMRItemBLL
         Dim complainttitem As HtmlInputHidden
         Dim ItemCount As Integer
         Dim RptCount As Integer
@@ -159,10 +159,10 @@ Partial Class EMR_SocialComplaintExam
         DTO = New DataTable
         Try
             ' load fav items
-            DTO = EMRItemDto.GetEmrFavouriteItems(Val(Request("Type")), CType(Session("DoCode"), String), "", "")
+            DTO = EMRItemBLL.GetEmrFavouriteItems(Val(Request("Type")), CType(Session("DoCode"), String), "", "")
             If DTO.Rows.Count = 0 Then
                 lblFavMessage.InnerText = "No Items in your favourites. Shown all items."
-                DTO = EMRItemDto.GetEmrItems(Request("Type"), "", "", "")
+                DTO = EMRItemBLL.GetEmrItems(Request("Type"), "", "", "")
                 If DTO.Rows.Count = 0 Then
                     lblFavMessage.InnerText = "No Items added."
                 End If
