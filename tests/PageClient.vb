@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Net
-Imports System.Text.RegularExpressions
 
 ' Drives the site over HTTP as a browser does: its cookie (the session), the form's fields, postbacks.
 Public Class PageClient

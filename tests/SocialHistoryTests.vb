@@ -143,7 +143,7 @@ Public Class SocialHistoryTests
     End Sub
 
     Private Function DetailsClass(Row As Integer) As String
-        Return Text.RegularExpressions.Regex.Match(Page.Html, "name=""" & Text.RegularExpressions.Regex.Escape(Page.RowField(Row, "txtDetails")) & """[^>]*class=""([^""]*)""").Groups(1).Value
+        Return Regex.Match(Page.Html, "name=""" & Regex.Escape(Page.RowField(Row, "txtDetails")) & """[^>]*class=""([^""]*)""").Groups(1).Value
     End Function
 
     <Test>
@@ -167,7 +167,7 @@ Public Class SocialHistoryTests
         Page.Open(PageUrl())
         Dim Entries As String = Page.Html.Substring(Page.Html.IndexOf("divPrevious_Entries"))
         StringAssert.DoesNotContain("Drugs", Entries)
-        Dim Words As String = String.Join(" ", Text.RegularExpressions.Regex.Matches(Entries, "_lblItem[^""]*"">([^<]*)<").Cast(Of Text.RegularExpressions.Match).Select(Function(m) m.Groups(1).Value))
+        Dim Words As String = String.Join(" ", Regex.Matches(Entries, "_lblItem[^""]*"">([^<]*)<").Cast(Of Match).Select(Function(m) m.Groups(1).Value))
         Assert.That(Words, [Is].EqualTo("Hour Day Week Month Year "))
     End Sub
 
